@@ -6,6 +6,7 @@ set -euo pipefail
 root=$(cd "$(dirname "$0")" && pwd)
 case "${1:-}" in
   001) exe=001_TMSSampleTMSSample/src/bin/Debug/net48/TMSSampleTMSSample.exe ;;
-  *) echo "usage: $0 001" >&2; exit 2 ;;
+  003) exe=003_TMSSample/src/bin/Debug/net48/TMS_Sample.exe ;;
+  *) echo "usage: $0 001|003" >&2; exit 2 ;;
 esac
 exec mono "$root/$exe"
