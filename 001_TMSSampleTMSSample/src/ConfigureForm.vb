@@ -6,7 +6,6 @@
 Public Class ConfigureForm
     Inherits System.Windows.Forms.Form
 
-    Private ReadOnly pnlGroups As New FlowLayoutPanel()
     Private ReadOnly rdoScanningMedia As RadioButton()
     Private ReadOnly rdoLightSourceToScan As RadioButton()
     Private ReadOnly rdoRGBColorDepth As RadioButton()
@@ -32,90 +31,87 @@ Public Class ConfigureForm
     ''' </summary>
     Private m_bIsScanningCardIR1PassSupported As Boolean = False
 
+    ''' <summary>Where the next group box goes.</summary>
+    Private m_ptNext As New Point(10, 10)
+
     Public Sub New()
         Text = "Configuration"
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False
         MinimizeBox = False
         StartPosition = FormStartPosition.CenterParent
-        ClientSize = New Size(560, 470)
-        pnlGroups.Dock = DockStyle.Fill
-        Controls.Add(pnlGroups)
+        ClientSize = New Size(640, 390)
 
-        Dim grpScan As FlowLayoutPanel = AddGroup("Scanning")
-        rdoScanningMedia = AddRadios(AddGroup("Scanning Media", grpScan), "Check", "Card")
-        rdoLightSourceToScan = AddRadios(AddGroup("Light Source", grpScan), "RGB", "IR", "RGB + IR")
-        rdoRGBColorDepth = AddRadios(AddGroup("RGB Color Depth", grpScan), "24 bit color", "8 bit gray", "1 bit")
-        rdoIRColorDepth = AddRadios(AddGroup("IR Color Depth", grpScan), "8 bit gray", "1 bit")
+        rdoScanningMedia = AddRadios("Scanning Media", "Check", "Card")
+        rdoLightSourceToScan = AddRadios("Light Source", "RGB", "IR", "RGB + IR")
+        rdoRGBColorDepth = AddRadios("RGB Color Depth", "24 bit color", "8 bit gray", "1 bit")
+        rdoIRColorDepth = AddRadios("IR Color Depth", "8 bit gray", "1 bit")
+
+        m_ptNext = New Point(220, 10)
         cmbResolution.DropDownStyle = ComboBoxStyle.DropDownList
         cmbResolution.Items.AddRange(New Object() {"600 dpi", "300 dpi", "240 dpi", "200 dpi", "120 dpi", "100 dpi"})
-        AddGroup("Resolution", grpScan).Controls.Add(cmbResolution)
+        AddControls("Resolution", cmbResolution)
         numNumberOfDocuments.Minimum = 1
         numNumberOfDocuments.Maximum = 255
-        AddGroup("Number of Documents", grpScan).Controls.Add(numNumberOfDocuments)
-        AddCheck(grpScan, chkScanSaveFile, "Save image files")
+        AddControls("Number of Documents", numNumberOfDocuments)
+        chkScanSaveFile.Text = "Save image files"
+        AddControls("Image", chkScanSaveFile)
+        rdoMICRFont = AddRadios("MICR Font", "15 CPI", "12 CPI")
+        chkMICRClearSpace.Text = "Clear space"
+        chkMICRSaveFile.Text = "Save MICR file"
+        AddControls("MICR", chkMICRClearSpace, chkMICRSaveFile)
 
-        Dim grpMicr As FlowLayoutPanel = AddGroup("MICR")
-        rdoMICRFont = AddRadios(AddGroup("Font", grpMicr), "15 CPI", "12 CPI")
-        AddCheck(grpMicr, chkMICRClearSpace, "Clear space")
-        AddCheck(grpMicr, chkMICRSaveFile, "Save MICR file")
-
-        Dim grpOcrAB As FlowLayoutPanel = AddGroup("OCR-AB")
-        rdoOcrABFont = AddRadios(AddGroup("Font", grpOcrAB), "OCR-A", "OCR-B")
-        AddCheck(grpOcrAB, chkOcrABOcrAB, "Read OCR-AB")
-        AddCheck(grpOcrAB, chkOcrABSaveFile, "Save OCR-AB file")
-
-        Dim grpBuzzer As FlowLayoutPanel = AddGroup("Buzzer")
-        AddCheck(grpBuzzer, chkBuzzerSuccess, "Success")
-        AddCheck(grpBuzzer, chkBuzzerDoubleFeed, "Double feed")
-        AddCheck(grpBuzzer, chkBuzzerError, "Error")
+        m_ptNext = New Point(430, 10)
+        rdoOcrABFont = AddRadios("OCR-AB Font", "OCR-A", "OCR-B")
+        chkOcrABOcrAB.Text = "Read OCR-AB"
+        chkOcrABSaveFile.Text = "Save OCR-AB file"
+        AddControls("OCR-AB", chkOcrABOcrAB, chkOcrABSaveFile)
+        chkBuzzerSuccess.Text = "Success"
+        chkBuzzerDoubleFeed.Text = "Double feed"
+        chkBuzzerError.Text = "Error"
+        AddControls("Buzzer", chkBuzzerSuccess, chkBuzzerDoubleFeed, chkBuzzerError)
 
         btnOK.Text = "OK"
         btnOK.DialogResult = DialogResult.OK
+        btnOK.SetBounds(440, 355, 90, 25)
         btnCancel.Text = "Cancel"
         btnCancel.DialogResult = DialogResult.Cancel
-        pnlGroups.Controls.Add(btnOK)
-        pnlGroups.Controls.Add(btnCancel)
+        btnCancel.SetBounds(540, 355, 90, 25)
+        Controls.Add(btnOK)
+        Controls.Add(btnCancel)
         AcceptButton = btnOK
         CancelButton = btnCancel
 
         AddHandler rdoScanningMedia(1).CheckedChanged, AddressOf UpdateCardIR
     End Sub
 
-    Private Function AddGroup(ByVal strTitle As String, Optional ByVal pnlParent As FlowLayoutPanel = Nothing) As FlowLayoutPanel
+    ''' <summary>
+    ''' Adds a group box holding the controls one under another, below the previous group box.
+    ''' </summary>
+    Private Sub AddControls(ByVal strTitle As String, ByVal ParamArray ctls As Control())
         Dim grp As New GroupBox()
-        Dim pnl As New FlowLayoutPanel()
         grp.Text = strTitle
-        grp.AutoSize = True
-        pnl.AutoSize = True
-        pnl.Dock = DockStyle.Fill
-        pnl.FlowDirection = If(pnlParent Is Nothing, FlowDirection.LeftToRight, FlowDirection.TopDown)
-        pnl.MaximumSize = New Size(540, 0)
-        grp.Controls.Add(pnl)
-        If pnlParent Is Nothing Then
-            pnlGroups.Controls.Add(grp)
-        Else
-            pnlParent.Controls.Add(grp)
-        End If
-        Return pnl
-    End Function
+        grp.SetBounds(m_ptNext.X, m_ptNext.Y, 200, 22 + ctls.Length * 24)
+        For i As Integer = 0 To ctls.Length - 1
+            ctls(i).SetBounds(10, 18 + i * 24, 180, 22)
+            grp.Controls.Add(ctls(i))
+        Next
+        Controls.Add(grp)
+        m_ptNext.Y += grp.Height + 6
+    End Sub
 
-    Private Function AddRadios(ByVal pnl As FlowLayoutPanel, ByVal ParamArray strTexts As String()) As RadioButton()
+    ''' <summary>
+    ''' Adds a group box of radio buttons, which makes them one choice.
+    ''' </summary>
+    Private Function AddRadios(ByVal strTitle As String, ByVal ParamArray strTexts As String()) As RadioButton()
         Dim rdos(strTexts.Length - 1) As RadioButton
         For i As Integer = 0 To strTexts.Length - 1
             rdos(i) = New RadioButton()
             rdos(i).Text = strTexts(i)
-            rdos(i).AutoSize = True
-            pnl.Controls.Add(rdos(i))
         Next
+        AddControls(strTitle, rdos)
         Return rdos
     End Function
-
-    Private Sub AddCheck(ByVal pnl As FlowLayoutPanel, ByVal chk As CheckBox, ByVal strText As String)
-        chk.Text = strText
-        chk.AutoSize = True
-        pnl.Controls.Add(chk)
-    End Sub
 
     Private Shared Sub SelectRadio(ByVal rdos As RadioButton(), ByVal nIndex As Integer)
         If nIndex >= 0 AndAlso nIndex < rdos.Length Then
