@@ -12,7 +12,7 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 passed=0
 failed=0
-for dll in */tests/bin/Debug/net48/*.Tests.dll; do
+for dll in */tests/bin/Debug/net48/*.Tests.dll */tests/*/bin/Debug/net48/*.Tests.dll; do
   out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -parallel none 2>&1) || true
   echo "$out"
   summary=$(echo "$out" | grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' | tail -1 || true)

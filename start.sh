@@ -7,6 +7,7 @@ root=$(cd "$(dirname "$0")" && pwd)
 case "${1:-}" in
   001) exe=001_TMSSampleTMSSample/src/bin/Debug/net48/TMSSampleTMSSample.exe ;;
   003) exe=003_TMSSample/src/bin/Debug/net48/TMS_Sample.exe ;;
-  *) echo "usage: $0 001|003" >&2; exit 2 ;;
+  004) exe=004_TMSSample/src/bin/Debug/net48/TMSSample004.exe ;;
+  *) echo "usage: $0 001|003|004" >&2; exit 2 ;;
 esac
 exec mono "$root/$exe"

@@ -1290,6 +1290,9 @@ Namespace TMS_Sample.TMS_Sample
             If (objConfigData.bCheck_BT_SymbolUPCA = True) Then
                 nBarcodeTypeMask = nBarcodeTypeMask Or MfBarcodeSymbol.SYMBLO_UPC_A
             End If
+            If (objConfigData.bCheck_BT_SymbolUPCE = True) Then
+                nBarcodeTypeMask = nBarcodeTypeMask Or MfBarcodeSymbol.SYMBLO_UPC_E
+            End If
 
             objBarcodeParam.SetBarcodeTypeMask(nBarcodeTypeMask)
 
