@@ -48,7 +48,7 @@ Namespace TMS_Sample.TMS_Sample
             FormBorderStyle = FormBorderStyle.FixedDialog
             MaximizeBox = False
             MinimizeBox = False
-            StartPosition = FormStartPosition.CenterParent
+            StartPosition = FormStartPosition.CenterScreen
             ClientSize = New Size(850, 470)
 
             rdoScanningMedia = AddRadios("Scanning Media", "Check", "Card")
