@@ -206,6 +206,26 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub PaperLeftInTheJamPocketPromptsUntilItIsRemovedThenTheCheckIsRead()
+        d.AddDocument("a", MICR)
+        Directory.CreateDirectory(Path.Combine(d.Feed, "jam"))
+        File.WriteAllText(Path.Combine(d.Feed, "jam", "card.png"), "")
+        Dim frm = d.Start(Of TMS_SampleForm)()
+        d.Answer = Function(strCaption, strText)
+                       ' The user takes the card out at the second prompt.
+                       If d.Messages.Count = 2 Then File.Delete(Path.Combine(d.Feed, "jam", "card.png"))
+                       Return DialogResult.OK
+                   End Function
+        d.Click(frm, "btnScan")
+        d.WaitUntil(Function() d.Messages.Count >= 2)
+        d.Pump(300)
+        Assert.Equal(2, d.Messages.Count)
+        d.Click(frm, "btnScan")
+        d.WaitUntil(Function() MicrText(frm) <> "")
+        Assert.Equal(MICR.Substring(5), MicrText(frm))
+    End Sub
+
+    <Fact>
     Public Sub ExitClosesTheProgramWithoutAnError()
         Dim frm = d.Start(Of TMS_SampleForm)()
         d.Click(frm, "btnExit")
