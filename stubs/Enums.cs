@@ -186,5 +186,5 @@ namespace com.epson.bank.driver
 
     public enum ScanUnit { UNIT_USE_CHECK = 0, UNIT_DEVICE0 = 0, SCAN_TARGET_CHECK = 0, Check = 0, UNIT_USE_CARD = 1, UNIT_DEVICE1 = 1, SCAN_TARGET_ID_CARD = 1, Card = 1 }
 
-    public enum WaterfallMode { WATERFALL_AUTO_DISABLED = 0, WATERFALL_OFF = 0 }
+    public enum WaterfallMode { WATERFALL_AUTO_DISABLED = 0, WATERFALL_OFF = 0, WATERFALL_MICR = 1, WATERFALL_BARCODE = 2 }
 }

@@ -34,8 +34,8 @@ Partial Class TMS_SampleForm
                     End If
                 End If
                 '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@
-            Catch
-                MyBase.Dispose(disposing)
+            Catch ex As Exception
+                ShowMessage(ex.Message, "Fail to Unload Module", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End If

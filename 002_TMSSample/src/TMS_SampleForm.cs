@@ -72,9 +72,9 @@ namespace TMS_Sample
                         }
                     }
                 }
-                catch
+                catch (Exception ex)
                 {
-                    base.Dispose(disposing);
+                    ShowMessage(ex.Message, "Fail to Unload Module", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
             base.Dispose(disposing);
@@ -919,13 +919,15 @@ namespace TMS_Sample
 
             CScanParam scanParam = new CScanParam();
             m_objDriverControl.GetScanParam(ref scanParam);
-            // Only scan and read-line settings are loaded from the driver here; image-quality
-            // settings stay at the configuration data's own defaults.
             ConvertScanParamToConfigData(scanParam, ref m_objConfigData);
 
             CMicrParam micrParam = new CMicrParam();
             m_objDriverControl.GetMicrParam(ref micrParam);
             ConvertMicrParamToConfigData(micrParam, ref m_objConfigData);
+
+            CIqaParam iqaParam = new CIqaParam();
+            m_objDriverControl.GetIqaParam(ref iqaParam);
+            ConvertIqaParamToConfigData(iqaParam, ref m_objConfigData);
         }
 
         // リソース文字列セット
@@ -1119,10 +1121,10 @@ namespace TMS_Sample
                     objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_OFF);
                     break;
                 case 1: // MICR読取り
-                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_OFF);
+                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_MICR);
                     break;
                 case 2: // バーコード読取り
-                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_OFF);
+                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_BARCODE);
                     break;
             }
 

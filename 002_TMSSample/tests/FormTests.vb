@@ -104,6 +104,16 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub ConfigurationSendsTheChosenWaterfallModeToTheDevice()
+        Dim frm = d.Start(Of TMS_SampleForm)()
+        Configure(frm, Sub(dlg) FormDriver.Member(Of ComboBox)(dlg, "cmbWaterfallMode").SelectedIndex = 1)
+        Dim objOption As New com.epson.bank.driver.MFOption()
+        FormDriver.Member(Of com.epson.bank.driver.MFDevice)(FormDriver.Member(Of CApp)(frm, "m_objDriverControl"), "m_objDevice") _
+            .SCNMICRFunctionContinuously(objOption, com.epson.bank.driver.FunctionType.FT_SET)
+        Assert.Equal(com.epson.bank.driver.WaterfallMode.WATERFALL_MICR, objOption.Waterfall)
+    End Sub
+
+    <Fact>
     Public Sub ScanCardShowsImagesWithoutMicr()
         d.AddDocument("card")
         Dim frm = d.Start(Of TMS_SampleForm)()

@@ -61,17 +61,18 @@ Public Class FormTests
 
     <Fact>
     Public Sub ConfigurationSetsBarcodeSymbolsAndTheDoubleFeedPocket()
-        d.AddDocument("a", MICR, "BARCODE=CODE39:X1", "BARCODE=EAN:4901234567894", "DOUBLEFEED=1")
+        d.AddDocument("a", MICR, "BARCODE=CODE39:X1", "BARCODE=EAN:4901234567894", "BARCODE=UPCE:01234565", "DOUBLEFEED=1")
         Dim frm = d.Start(Of TMS_SampleForm)()
         Configure(frm, Sub(dlg)
                            FormDriver.Member(Of CheckBox)(dlg, "chkBTSymbolCode39").Checked = False
                            FormDriver.Member(Of CheckBox)(dlg, "chkBTSymbolEAN").Checked = True
+                           FormDriver.Member(Of CheckBox)(dlg, "chkBTSymbolUPCE").Checked = True
                            FormDriver.Member(Of CheckBox)(dlg, "chkDFDetect").Checked = True
                            FormDriver.Member(Of ComboBox)(dlg, "cmbDFEjectPocket").SelectedIndex = 1
                        End Sub)
         d.Click(frm, "btnScan")
         d.WaitUntil(Function() d.Pocket("sub").Length > 0 AndAlso Text(frm, "edtBarcodeData") <> "")
-        Assert.Equal("4901234567894", Text(frm, "edtBarcodeData"))
+        Assert.Equal("4901234567894 01234565", Text(frm, "edtBarcodeData"))
         Assert.Equal({"a.png", "a.txt"}, d.Pocket("sub"))
         Assert.Empty(d.Messages)
     End Sub

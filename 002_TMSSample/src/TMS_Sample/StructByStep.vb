@@ -1,9 +1,9 @@
 Namespace TMS_Sample.TMS_Sample
     ''' <summary>
     ''' The configuration dialog's settings, as radio, combo and check box indices. TMS_SampleForm
-    ''' translates them to and from the driver parameters. The IQA fields are never read back from
-    ''' the driver, so their defaults are those of a new CIqaParam: detection, cancel and every
-    ''' test off, and no eject pocket index (CIqaParam's pocket 34 has none in the combo box).
+    ''' translates them to and from the driver parameters. The IQA field defaults are those of a
+    ''' new CIqaParam: detection, cancel and every test off, and no eject pocket index (CIqaParam's
+    ''' pocket 34 has none in the combo box).
     ''' </summary>
     Public Class StructByStep
         Public nRadio_ScanningMedia As Integer = 0

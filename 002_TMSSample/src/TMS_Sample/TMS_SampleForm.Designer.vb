@@ -20,8 +20,8 @@ Namespace TMS_Sample.TMS_Sample
                             ShowErrorMessage(result)
                         End If
                     End If
-                Catch
-                    MyBase.Dispose(disposing)
+                Catch ex As Exception
+                    ShowMessage(ex.Message, "Fail to Unload Module", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
             MyBase.Dispose(disposing)

@@ -780,6 +780,10 @@ Namespace TMS_Sample.TMS_Sample
             Dim objMicrParam = New CMicrParam
             m_objDriverControl.GetMicrParam(objMicrParam)
             Call ConvertMicrParamToConfigData(objMicrParam, m_objConfigData)
+            'Get IQA parameter (default)
+            Dim objIqaParam = New CIqaParam
+            m_objDriverControl.GetIqaParam(objIqaParam)
+            Call ConvertIqaParamToConfigData(objIqaParam, m_objConfigData)
         End Sub
 
         Private Sub LoadResourceString()
@@ -942,9 +946,9 @@ Namespace TMS_Sample.TMS_Sample
                 Case 0
                     objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_AUTO_DISABLED)
                 Case 1
-                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_AUTO_DISABLED)
+                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_MICR)
                 Case 2
-                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_AUTO_DISABLED)
+                    objOptionParam.SetWaterfall(WaterfallMode.WATERFALL_BARCODE)
             End Select
             ' Activation
             Select Case (objConfigData.nRadio_ActivationMode)

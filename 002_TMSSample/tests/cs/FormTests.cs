@@ -101,6 +101,17 @@ namespace TMS_Sample.Tests002cs
         }
 
         [Fact]
+        public void ConfigurationSendsTheChosenWaterfallModeToTheDevice()
+        {
+            var frm = d.Start<TMS_SampleForm>();
+            Configure(frm, dlg => FormDriver.Member<ComboBox>(dlg, "cmbWaterfallMode").SelectedIndex = 2);
+            var option = new com.epson.bank.driver.MFOption();
+            FormDriver.Member<com.epson.bank.driver.MFDevice>(FormDriver.Member<object>(frm, "m_objDriverControl"), "m_objDevice")
+                .SCNMICRFunctionContinuously(option, com.epson.bank.driver.FunctionType.FT_SET);
+            Assert.Equal(com.epson.bank.driver.WaterfallMode.WATERFALL_BARCODE, option.Waterfall);
+        }
+
+        [Fact]
         public void ScanCardShowsImagesWithoutMicr()
         {
             d.AddDocument("card");
