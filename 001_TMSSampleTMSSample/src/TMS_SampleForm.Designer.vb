@@ -21,7 +21,7 @@ Partial Class TMS_SampleForm
             '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@
             '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@
             '   Terminate the EPSON BankDriver.
-            Dim enResult As Driver.ErrorCode = 0 'ErrorCode.SUCCESS
+            Dim enResult As Driver.ErrorCode = Driver.ErrorCode.SUCCESS
 
             Try
                 '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@
@@ -29,7 +29,7 @@ Partial Class TMS_SampleForm
                 If m_objDriverControl IsNot Nothing Then
                     '   Terminates the EPSON BankDriver.
                     enResult = TerminateDriver()
-                    If Not enResult = 0 Then
+                    If Not enResult = Driver.ErrorCode.SUCCESS Then
                         ShowErrorMessage(enResult)
                     End If
                 End If

@@ -464,7 +464,7 @@ Public Class TMS_SampleForm
 
         ' 0 is SUCCESS. Any other code shows its GetErrorString text in place of the MICR line,
         ' for example "ERR_MICR_NODATA(-1040)".
-        If errResult = 0 Then ' errResult equals Driver.ErrorCode.ERR_SUCCESS.
+        If errResult = Driver.ErrorCode.SUCCESS Then
             '//--------------------------------------------------------------------------------------
             '//   Returns the 'MICR data, Amount, Bank number, and Serial number' which is detected 
             '//   from the document.
@@ -524,7 +524,7 @@ Public Class TMS_SampleForm
             Exit Sub
         End If
 
-        If errResult = 0 Then ' errResult equals Driver.ErrorCode.ERR_SUCCESS.
+        If errResult = Driver.ErrorCode.SUCCESS Then
             '//--------------------------------------------------------------------------------------
             '//   Returns the 'OCR-AB strings' which is detected from the document.
             Me.edtOcrABText.Text = objOcrABResult.GetOcrStr
@@ -842,7 +842,7 @@ Public Class TMS_SampleForm
     ' </summary>
     Private Function InitializeDriver() As Boolean
 
-        Dim enRet As Driver.ErrorCode = 0 'ErrorCode.SUCCESS
+        Dim enRet As Driver.ErrorCode = Driver.ErrorCode.SUCCESS
         Dim result As DialogResult = DialogResult.None
         Dim strCaption As String = Nothing
 
@@ -2422,7 +2422,7 @@ Public Class TMS_SampleForm
 
         '   Checks error.
         '   There is an error, displays a message and exit.
-        If Not errResult = 0 Then ' errResult equals Driver.ErrorCode.ERR_SUCCESS.
+        If Not errResult = Driver.ErrorCode.SUCCESS Then
             '   Displays the error.
             ShowErrorMessage(errResult)
 
