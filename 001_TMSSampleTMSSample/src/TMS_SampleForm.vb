@@ -1666,10 +1666,7 @@ Public Class TMS_SampleForm
     ' Sets the text of the components according to the resource strings.
     ' </summary>
     Private Sub LoadResourceString()
-        Dim csvResult As String
-
-        csvResult = "TM-S Sample Program"
-        Me.Text = csvResult
+        Me.Text = "TM-S Sample Program"
 
         '//-----------------------------------------------------------------------------------
         '//   Sets the texts of the controls
