@@ -2383,7 +2383,7 @@ Public Class TMS_SampleForm
         If (imgBmp.Width * stImage.Height < stImage.Width * imgBmp.Height) Then
             dispWidth = (stImage.Height * imgBmp.Width) _
                             \ imgBmp.Height
-            stImage.Image = New Bitmap(CType(imgBmp, Image), _
+            stImage.Image = New Bitmap(imgBmp, _
                                        dispWidth, _
                                        stImage.Height)
         Else
@@ -2391,7 +2391,7 @@ Public Class TMS_SampleForm
             ' \ 2000 = 145 at width 580. Integer division drops any fraction.
             dispHeight = (stImage.Width * imgBmp.Height) _
                              \ imgBmp.Width
-            stImage.Image = New Bitmap(CType(imgBmp, Image), _
+            stImage.Image = New Bitmap(imgBmp, _
                                        stImage.Width, dispHeight)
         End If
 
