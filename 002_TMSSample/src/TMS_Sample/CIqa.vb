@@ -20,7 +20,7 @@ Namespace TMS_Sample.TMS_Sample
 		''' shared MfIqa and MfIqaResult objects, and the user's choices through it.
 		''' </summary>
 		Public Function Init(objProperty As CProperty) As ErrorCode
-			Dim errcode As ErrorCode = CType(0, ErrorCode)
+			Dim errcode As ErrorCode = ErrorCode.SUCCESS
 
 			m_objProperty = objProperty
 
@@ -30,14 +30,14 @@ Namespace TMS_Sample.TMS_Sample
 		Public Function SetIqaSetting() As ErrorCode
 			' Throughout this class 0 is the only value treated as success, and any other code is
 			' passed straight back to the caller.
-			Dim errcode As ErrorCode = CType(0, ErrorCode)
+			Dim errcode As ErrorCode = ErrorCode.SUCCESS
 
 			' Set Iqa Detect Function
-			errcode = m_objProperty.GetMfDevice().SCNMICRFunctionContinuously(m_objProperty.GetMfIqa(), CType(54, FunctionType))
+			errcode = m_objProperty.GetMfDevice().SCNMICRFunctionContinuously(m_objProperty.GetMfIqa(), FunctionType.FT_SET)
 
 			' If the first device call fails, MfIqa is left untouched and the second call is never
 			' made.
-			If errcode <> CType(0, ErrorCode) Then
+			If errcode <> ErrorCode.SUCCESS Then
 				Return errcode
 			End If
 
@@ -51,7 +51,7 @@ Namespace TMS_Sample.TMS_Sample
 			' Only when detection equals 1 are the cancel mode, the individual tests and the image
 			' format copied. For any other value MfIqa keeps whatever those fields already held,
 			' possibly from an earlier call.
-			If m_objProperty.GetIqaDetect() = CType(1, MfErrorSelect) Then
+			If m_objProperty.GetIqaDetect() = MfErrorSelect.ES_ENABLE Then
 				m_objProperty.GetMfIqa().Cancel = m_objProperty.GetIqaCancel()
 				m_objProperty.GetMfIqa().Undersize = m_objProperty.GetUnderSize()
 				m_objProperty.GetMfIqa().Oversize = m_objProperty.GetOverSize()
@@ -72,20 +72,20 @@ Namespace TMS_Sample.TMS_Sample
 
 				' Colour depth 1 selects format 1, and every other depth selects format 6, so a
 				' new depth value falls into the else branch.
-				If m_objProperty.GetIqaColorDepth() = CType(1, com.epson.bank.driver.ColorDepth) Then
-					m_objProperty.GetMfIqa().ImageFormat = CType(1, com.epson.bank.driver.Format)
+				If m_objProperty.GetIqaColorDepth() = com.epson.bank.driver.ColorDepth.CD_COLOR_1_MONOCHROME Then
+					m_objProperty.GetMfIqa().ImageFormat = com.epson.bank.driver.Format.FORMAT_TIFF
 				Else
-					m_objProperty.GetMfIqa().ImageFormat = CType(6, com.epson.bank.driver.Format)
+					m_objProperty.GetMfIqa().ImageFormat = com.epson.bank.driver.Format.FORMAT_JPEG
 				End If
 			End If
 
 			' Set Iqa Function
-			errcode = m_objProperty.GetMfDevice().SCNMICRFunctionContinuously(m_objProperty.GetMfIqa(), CType(22, FunctionType))
+			errcode = m_objProperty.GetMfDevice().SCNMICRFunctionContinuously(m_objProperty.GetMfIqa(), FunctionType.FT_MEAS)
 
 			' The same MfIqa object was passed to the first call and then filled in above, so this
 			' second call is what sends the new parameters. Moving the assignments after it would
 			' leave them unsent.
-			If errcode <> CType(0, ErrorCode) Then
+			If errcode <> ErrorCode.SUCCESS Then
 				Return errcode
 			End If
 
@@ -97,7 +97,7 @@ Namespace TMS_Sample.TMS_Sample
 		''' transaction.
 		''' </summary>
 		Public Function GetIqaResult(ByRef objIqaResult As CIqaResult) As ErrorCode
-			Dim errcode As ErrorCode = CType(0, ErrorCode)
+			Dim errcode As ErrorCode = ErrorCode.SUCCESS
 
 			' The object is never created here even though it is ByRef, so the caller must
 			' allocate it. Nothing returns -9999 without touching the device.
@@ -109,7 +109,7 @@ Namespace TMS_Sample.TMS_Sample
 			' shared MfIqaResult. On failure objIqaResult is left exactly as it was passed in.
 			errcode = m_objProperty.GetMfDevice().GetIqaResult(m_objProperty.GetTransactionNumber(), m_objProperty.GetMfIqaResult())
 
-			If errcode <> CType(0, ErrorCode) Then
+			If errcode <> ErrorCode.SUCCESS Then
 				Return errcode
 			End If
 
@@ -188,25 +188,25 @@ Namespace TMS_Sample.TMS_Sample
 		''' until detection is changed to 1.
 		''' </summary>
 		Public Sub New()
-			m_eIqaDetect = CType(0, MfErrorSelect)
-			m_eColorDepth = CType(1, com.epson.bank.driver.ColorDepth)
-			m_eCancel = CType(0, MfCancel)
+			m_eIqaDetect = MfErrorSelect.ES_DISABLE
+			m_eColorDepth = com.epson.bank.driver.ColorDepth.CD_COLOR_1_MONOCHROME
+			m_eCancel = MfCancel.CNC_DISABLE
 			m_eEjectPocket = CType(34, MfEject)
-			m_eUnderSize = CType(0, MfIqaTest)
-			m_eOverSize = CType(0, MfIqaTest)
-			m_eMinCompressed = CType(0, MfIqaTest)
-			m_eMaxCompressed = CType(0, MfIqaTest)
-			m_eFrontRearImageMismatch = CType(0, MfIqaTest)
-			m_eImageTooLight = CType(0, MfIqaTest)
-			m_eImageTooDark = CType(0, MfIqaTest)
-			m_eStreaks = CType(0, MfIqaTest)
-			m_eSpotNoise = CType(0, MfIqaTest)
-			m_eOutOfFocus = CType(0, MfIqaTest)
-			m_eFoldedTornCorner = CType(0, MfIqaTest)
-			m_eFoldedTornEdge = CType(0, MfIqaTest)
-			m_eExcessiveSkew = CType(0, MfIqaTest)
-			m_eCarbon = CType(0, MfIqaTest)
-			m_ePiggyback = CType(0, MfIqaTest)
+			m_eUnderSize = MfIqaTest.IQA_DISABLE
+			m_eOverSize = MfIqaTest.IQA_DISABLE
+			m_eMinCompressed = MfIqaTest.IQA_DISABLE
+			m_eMaxCompressed = MfIqaTest.IQA_DISABLE
+			m_eFrontRearImageMismatch = MfIqaTest.IQA_DISABLE
+			m_eImageTooLight = MfIqaTest.IQA_DISABLE
+			m_eImageTooDark = MfIqaTest.IQA_DISABLE
+			m_eStreaks = MfIqaTest.IQA_DISABLE
+			m_eSpotNoise = MfIqaTest.IQA_DISABLE
+			m_eOutOfFocus = MfIqaTest.IQA_DISABLE
+			m_eFoldedTornCorner = MfIqaTest.IQA_DISABLE
+			m_eFoldedTornEdge = MfIqaTest.IQA_DISABLE
+			m_eExcessiveSkew = MfIqaTest.IQA_DISABLE
+			m_eCarbon = MfIqaTest.IQA_DISABLE
+			m_ePiggyback = MfIqaTest.IQA_DISABLE
 		End Sub
 
 		Public Sub SetIqaDetect(eIqaDetect As MfErrorSelect)
@@ -415,23 +415,23 @@ Namespace TMS_Sample.TMS_Sample
 		''' device reported as 0.
 		''' </summary>
 		Public Sub New()
-			m_eUndersize = CType(0, MfIqaResultValue)
-			m_eOversize = CType(0, MfIqaResultValue)
-			m_eMinCompressed = CType(0, MfIqaResultValue)
-			m_eMaxCompressed = CType(0, MfIqaResultValue)
-			m_eFrontRearImageMismatch = CType(0, MfIqaResultValue)
-			m_eImageTooLight = CType(0, MfIqaResultValue)
-			m_eImageTooDark = CType(0, MfIqaResultValue)
-			m_eHorizontalStreaksPresent = CType(0, MfIqaResultValue)
-			m_eSpotNosise = CType(0, MfIqaResultValue)
-			m_eOutOfFocus = CType(0, MfIqaResultValue)
-			m_eFoldedTornCorner = CType(0, MfIqaResultValue)
-			m_eFoldedTornEdge = CType(0, MfIqaResultValue)
-			m_eFramingError = CType(0, MfIqaResultValue)
-			m_eExcessiveSkew = CType(0, MfIqaResultValue)
-			m_eCarbonStripDetection = CType(0, MfIqaResultValue)
-			m_ePiggyback = CType(0, MfIqaResultValue)
-			m_ePartialImage = CType(0, MfIqaResultValue)
+			m_eUndersize = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eOversize = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eMinCompressed = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eMaxCompressed = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eFrontRearImageMismatch = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eImageTooLight = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eImageTooDark = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eHorizontalStreaksPresent = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eSpotNosise = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eOutOfFocus = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eFoldedTornCorner = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eFoldedTornEdge = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eFramingError = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eExcessiveSkew = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_eCarbonStripDetection = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_ePiggyback = MfIqaResultValue.MF_IQA_NOT_TESTED
+			m_ePartialImage = MfIqaResultValue.MF_IQA_NOT_TESTED
 		End Sub
 
 		Public Sub SetUnderSize(eUndersize As MfIqaResultValue)
