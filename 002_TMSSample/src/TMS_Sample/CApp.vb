@@ -55,7 +55,7 @@ Namespace TMS_Sample.TMS_Sample
             Try
                 objDevice = New MFDevice()
             Catch
-                Return CType(-9999, ErrorCode)
+                Return ErrorCode.ERR_EPSONTMS_IMAGESCAN_NOT_INSTALLED
             End Try
 
             errResult = objDevice.OpenDevice()

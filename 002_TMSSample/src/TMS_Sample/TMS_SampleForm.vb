@@ -471,7 +471,7 @@ Namespace TMS_Sample.TMS_Sample
             ' of -9999 gets the driver-not-installed text, and every other failure gets the
             ' connection text with the error name as the caption.
             While result <> ErrorCode.SUCCESS
-                If (result = -9999) Then
+                If (result = ErrorCode.ERR_EPSONTMS_IMAGESCAN_NOT_INSTALLED) Then
                     resultShow = ShowMessage("Failed to load a module." + vbCrLf + "Please make sure the driver is installed.", "Fail to Load Module", _
                                              MessageBoxButtons.OKCancel, MessageBoxIcon.Error)
                 Else
