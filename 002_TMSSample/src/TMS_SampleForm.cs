@@ -1799,9 +1799,6 @@ namespace TMS_Sample
                 {
                     if (cImageResult.GetImageData() != null)
                     {
-                        cImageResult.GetImageData();
-                        cImageResult.GetImageSize();
-
                         int nTransactionNumber = cImageResult.GetTransactionNumber();
                         string strPathName = PrepareFolder();
                         // Example: transaction 7, infrared back side gives

@@ -242,8 +242,7 @@ Namespace TMS_Sample.TMS_Sample
                 ' On failure the text box shows the error name, for example
                 ' "ERR_MICR_NODATA(-1040)", instead of MICR characters.
                 If errResult = ErrorCode.SUCCESS Then
-                    Dim strMicr = objMicrResult.GetMicrStr()
-                    edtMicrText.Text = strMicr
+                    edtMicrText.Text = objMicrResult.GetMicrStr()
                 Else
                     edtMicrText.Text = GetErrorString(errResult)
                 End If
@@ -1432,8 +1431,6 @@ Namespace TMS_Sample.TMS_Sample
             End If
             Try
                 If objImageResult.GetImageData IsNot Nothing Then
-                    Dim imgStreamData As Stream = objImageResult.GetImageData()
-                    Dim imageSize As Integer = objImageResult.GetImageSize()
                     Dim transactionNumber As Integer = objImageResult.GetTransactionNumber()
 
                     'Create folder
