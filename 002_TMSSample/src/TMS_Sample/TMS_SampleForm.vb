@@ -1434,7 +1434,7 @@ Namespace TMS_Sample.TMS_Sample
                     Dim transactionNumber As Integer = objImageResult.GetTransactionNumber()
 
                     'Create folder
-                    Dim dateFolder As String = PrepareFolder()
+                    Dim directoryPath As String = PrepareFolder()
                     Dim filePath As String
                     Dim fileExtension As String
                     If eColorDepth = ColorDepth.CD_COLOR_1_MONOCHROME Then
@@ -1445,7 +1445,7 @@ Namespace TMS_Sample.TMS_Sample
                     ' Example: transaction 7 with an IR back image gives "007_Image_IR_Back.jpg",
                     ' and with a colour front image gives "007_Image_Front.jpg". The "000" format
                     ' only pads, so 1234 stays "1234".
-                    filePath = System.IO.Path.Combine(dateFolder, String.Concat(transactionNumber.ToString("000") _
+                    filePath = System.IO.Path.Combine(directoryPath, String.Concat(transactionNumber.ToString("000") _
                         , "_Image_", If(objImageResult.GetLightSource() = ImageType.IMG_TYPE_MONO, "IR_", "") _
                         , If(objImageResult.GetFace() = ScanSide.SCAN_BACK, "Back", "Front") _
                         , ".", fileExtension))
