@@ -761,8 +761,7 @@ Namespace TMS_Sample.TMS_Sample
 #Region "Configure dialog"
 
         ''' <summary>
-        ''' Only the scan and MICR defaults are loaded from the driver here. The IQA fields keep
-        ''' whatever StructByStep starts with.
+        ''' The scan, MICR and IQA defaults are loaded from the driver here.
         ''' </summary>
         Private Sub InitializeConfigData()
             'Get default value
