@@ -142,7 +142,7 @@ namespace TMS_Sample
                         // value.
                         m_objDriverControl.GetDeviceStatus(ref ASB);
                     }
-                    while (((int)ASB & 0x20) == 0x20);
+                    while ((ASB & com.epson.bank.driver.ASB.ASB_COVER_OPEN) == com.epson.bank.driver.ASB.ASB_COVER_OPEN);
                     m_objDriverControl.CancelError();
                     break;
 
@@ -160,9 +160,9 @@ namespace TMS_Sample
                         // are set together; if any one of them is clear, the dialog is shown
                         // again. For example, a status with only 0x40000 and 0x200000 set still
                         // loops.
-                        while (((int)ASB & 0x40000) != 0x40000 ||
-                            ((int)ASB & 0x40000000) != 0x40000000 ||
-                            ((int)ASB & 0x200000) != 0x200000);
+                        while ((ASB & com.epson.bank.driver.ASB.ASB_ERRPAPERJAM) != com.epson.bank.driver.ASB.ASB_ERRPAPERJAM ||
+                            (ASB & com.epson.bank.driver.ASB.ASB_BUSY) != com.epson.bank.driver.ASB.ASB_BUSY ||
+                            (ASB & com.epson.bank.driver.ASB.ASB_PAPPIS) != com.epson.bank.driver.ASB.ASB_PAPPIS);
                         m_objDriverControl.CancelError();
                     }
                     else
