@@ -280,7 +280,7 @@ namespace TMS_Sample
             {
                 // Code -9999 gets its own message about loading the driver module. Every other
                 // failure shows the connection message, with the code's name as the caption.
-                if ((int)errResult == -9999)
+                if (errResult == com.epson.bank.driver.ErrorCode.ERR_LOAD_MODULE)
                 {
                     iMsgResult = ShowMessage("Failed to load a module.\r\nPlease make sure the driver is installed.", "Fail to Load Module",
                         MessageBoxButtons.OKCancel, MessageBoxIcon.Error);
