@@ -10,7 +10,7 @@ Namespace TMS_Sample.TMS_Sample
                 If Not (components Is Nothing) Then
                     components.Dispose()
                 End If
-                Dim errResult As ErrorCode = CType(Nothing, ErrorCode)
+                Dim errResult As ErrorCode
                 Try
                     If Not (m_objDriverControl Is Nothing) Then
                         errResult = TerminateDriver()

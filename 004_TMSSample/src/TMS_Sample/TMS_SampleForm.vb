@@ -399,7 +399,7 @@ Namespace TMS_Sample.TMS_Sample
             ' The dialog is shown only when both the device info and the maintenance counters were
             ' read. If either read fails, the dialog stays hidden and CancelError is sent.
             If (m_DeviceInfoDlg.Visible = False) Then
-                Dim nRet As ErrorCode = CType(Nothing, ErrorCode)
+                Dim nRet As ErrorCode
                 Dim objDeviceInfo As CDeviceInfo = New CDeviceInfo
                 nRet = m_objDriverControl.GetDeviceInfo(objDeviceInfo)
                 If (nRet = ErrorCode.MS_FM_ERR_SUCCESS) Then
@@ -432,10 +432,10 @@ Namespace TMS_Sample.TMS_Sample
                 Return False
             End If
 
-            Dim errRet As ErrorCode = CType(Nothing, ErrorCode)
-            Dim eMbox As DialogResult = CType(Nothing, DialogResult)
+            Dim errRet As ErrorCode
+            Dim eMbox As DialogResult
             Dim errMsg As String = Nothing
-            eMbox = CType(DialogResult.None, DialogResult)
+            eMbox = DialogResult.None
             errRet = m_objDriverControl.InitDevice()
             ' Each OK retries InitDevice; Cancel returns False and the form closes. A result of
             ' -9999 gets the driver-install message. Any other code gets the connection message,
@@ -482,7 +482,7 @@ Namespace TMS_Sample.TMS_Sample
         Private Function TerminateDriver() As ErrorCode
             Dim errResult As ErrorCode
             If (m_objDriverControl Is Nothing) Then
-                Return CType(ErrorCode.MS_FM_ERR_NO_MEMORY, ErrorCode)
+                Return ErrorCode.MS_FM_ERR_NO_MEMORY
             End If
 
             errResult = m_objDriverControl.ExitDevice()
@@ -1067,7 +1067,7 @@ Namespace TMS_Sample.TMS_Sample
             ' The displayed bitmap is a copy made here, and it reaches the form field through the
             ' ByRef parameter. If GetScanImage fails, the field keeps its earlier value, which
             ' btnScan_Click has already set to Nothing.
-            Image = New Bitmap(CType(cImageResult.GetBitmapImage(), System.Drawing.Image))
+            Image = New Bitmap(cImageResult.GetBitmapImage())
 
             If bSave Then
                 Dim szExtension As String
@@ -1179,10 +1179,10 @@ Namespace TMS_Sample.TMS_Sample
             ' is drawn at 400x200. Integer division rounds down.
             If (biImage.Width * stImage.Height < stImage.Width * biImage.Height) Then
                 nWidth = (stImage.Height * biImage.Width) \ biImage.Height
-                stImage.Image = New Bitmap(CType(biImage, Image), nWidth, stImage.Height)
+                stImage.Image = New Bitmap(biImage, nWidth, stImage.Height)
             Else
                 nHeight = (stImage.Width * biImage.Height) \ biImage.Width
-                stImage.Image = New Bitmap(CType(biImage, Image), stImage.Width, nHeight)
+                stImage.Image = New Bitmap(biImage, stImage.Width, nHeight)
             End If
 
         End Sub
