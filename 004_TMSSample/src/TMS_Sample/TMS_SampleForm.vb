@@ -85,7 +85,7 @@ Namespace TMS_Sample.TMS_Sample
                     Do
                         ShowMessage("Cover is open." & ControlChars.NewLine + "Close the cover and then click OK.", "Cover Open", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         m_objDriverControl.GetDeviceStatus(asbStatus)
-                    Loop While ((CInt(asbStatus) And 32) = 32)
+                    Loop While ((asbStatus And ASB.ASB_COVER_OPEN) = ASB.ASB_COVER_OPEN)
                     'Cancel processing after the cover is closed.
                     m_objDriverControl.CancelError()
 
@@ -441,7 +441,7 @@ Namespace TMS_Sample.TMS_Sample
             ' -9999 gets the driver-install message. Any other code gets the connection message,
             ' with the error name as caption.
             Do While (errRet <> ErrorCode.MS_FM_ERR_SUCCESS)
-                If (errRet = CType(-9999, ErrorCode)) Then
+                If (errRet = ErrorCode.ERR_LOAD_MODULE) Then
                     eMbox = ShowMessage("Failed to load a module." & ControlChars.NewLine + "Please make sure the driver is installed.", "Fail to Load Module", MessageBoxButtons.OKCancel, MessageBoxIcon.Error)
                 Else
                     errMsg = GetErrorString(errRet)
