@@ -1092,8 +1092,6 @@ Namespace TMS_Sample.TMS_Sample
                 ' box. The displayed image is already set at this point and stays.
                 Try
                     If (Not cImageResult.GetImageData() Is Nothing) Then
-                        Dim nImageDataStream As System.IO.Stream = cImageResult.GetImageData()
-                        Dim nImageSize As Integer = cImageResult.GetImageSize()
                         Dim nTransactionNumber As Integer = cImageResult.GetTransactionNumber()
 
                         Dim szPath As String = PrepareFolder()
