@@ -148,7 +148,7 @@ Namespace TMS_Sample.TMS_Sample
             End If
 
             ' Image saving follows bCheck_Scan_SaveFile as it stands when this callback runs.
-            Dim bRet = m_objConfigData.bCheck_Scan_SaveFile
+            Dim bSave = m_objConfigData.bCheck_Scan_SaveFile
 
             Dim scanParam = New CScanParam()
             ' Resolution and colour depth come from the driver's current scan parameters, not from
@@ -159,16 +159,16 @@ Namespace TMS_Sample.TMS_Sample
             ' This must match the boxes UpdateControls makes visible. Any other value fetches no
             ' image.
             If (m_objConfigData.nRadio_LightSourceToScan = 0) Then
-                UpdateImageData(ScanSide.FRONT, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image2Front, bRet)
-                UpdateImageData(ScanSide.BACK, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image2Back, bRet)
+                UpdateImageData(ScanSide.FRONT, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image2Front, bSave)
+                UpdateImageData(ScanSide.BACK, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image2Back, bSave)
             ElseIf (m_objConfigData.nRadio_LightSourceToScan = 1) Then
-                UpdateImageData(ScanSide.FRONT, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image2Front, bRet)
-                UpdateImageData(ScanSide.BACK, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image2Back, bRet)
+                UpdateImageData(ScanSide.FRONT, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image2Front, bSave)
+                UpdateImageData(ScanSide.BACK, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image2Back, bSave)
             ElseIf (m_objConfigData.nRadio_LightSourceToScan = 2) Then
-                UpdateImageData(ScanSide.FRONT, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image4RGBFront, bRet)
-                UpdateImageData(ScanSide.BACK, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image4RGBBack, bRet)
-                UpdateImageData(ScanSide.FRONT, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image4IrFront, bRet)
-                UpdateImageData(ScanSide.BACK, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image4IrBack, bRet)
+                UpdateImageData(ScanSide.FRONT, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image4RGBFront, bSave)
+                UpdateImageData(ScanSide.BACK, ImageType.RGB, scanParam.GetResolution(), scanParam.GetRGBColorDepth(), m_Image4RGBBack, bSave)
+                UpdateImageData(ScanSide.FRONT, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image4IrFront, bSave)
+                UpdateImageData(ScanSide.BACK, ImageType.IR1, scanParam.GetResolution(), scanParam.GetIRColorDepth(), m_Image4IrBack, bSave)
             End If
 
             'Ask UI thread to update image.
@@ -1638,7 +1638,7 @@ Namespace TMS_Sample.TMS_Sample
         ''' or BeginInvoke.
         ''' </summary>
         Private Delegate Sub DisplayMicrTextType(ByVal errResult As ErrorCode, ByVal objMicrResult As CMicrResult)
-        Private Delegate Sub DisplayBarcodeTextType(ByVal errResult As ErrorCode, ByVal objMicrResult As CBarcodeResult)
+        Private Delegate Sub DisplayBarcodeTextType(ByVal errResult As ErrorCode, ByVal objBarcodeResult As CBarcodeResult)
         Private Delegate Sub ShowErrorMessageType(ByVal errResult As ErrorCode)
         Private Delegate Function ShowMessageType(ByVal text As String, ByVal caption As String, ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
 
