@@ -25,7 +25,7 @@ Class CBarcode
 
     End Function
 
-    Public Shadows Function SetBarcodeSetting() As ErrorCode
+    Public Function SetBarcodeSetting() As ErrorCode
 
         Dim nErr As ErrorCode = ErrorCode.SUCCESS
 
@@ -62,7 +62,7 @@ Class CBarcode
 
     End Function
 
-    Public Shadows Function GetBarcode(ByRef objBarcodeResult As CBarcodeResult) As ErrorCode
+    Public Function GetBarcode(ByRef objBarcodeResult As CBarcodeResult) As ErrorCode
 
         Dim nErr As ErrorCode = ErrorCode.SUCCESS
 
