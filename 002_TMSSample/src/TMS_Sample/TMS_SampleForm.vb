@@ -526,33 +526,32 @@ Namespace TMS_Sample.TMS_Sample
                 Me.Invoke(Me.ShowErrorMessage, New Object() {errResult})
             Else
                 Select Case errResult
-                    ' The cases compare against numeric literals, so each number must equal the
-                    ' ErrorCode value named in its comment. Unlisted codes fall to Case Else.
-                    Case -10 'ErrorCode.ERR_TYPE
+                    ' Unlisted codes fall to Case Else.
+                    Case ErrorCode.ERR_TYPE
                         MessageBox.Show("Undefined parameter.", "ERR_TYPE (-10)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -20 'ErrorCode.ERR_OPENED
+                    Case ErrorCode.ERR_OPENED
                         MessageBox.Show("The port is already used by the other application." + vbCrLf + " Close the application.", "ERR_OPENED (-20)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -30 'ErrorCode.ERR_NO_PRINTER
+                    Case ErrorCode.ERR_NO_PRINTER
                         MessageBox.Show("Device is powered off or is not connected.." + vbCrLf + " Check the device status.", "ERR_NO_PRINTER (-30)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -40 'ErrorCode.ERR_NO_TARGET
+                    Case ErrorCode.ERR_NO_TARGET
                         MessageBox.Show("The installed USB driver is not supported." + vbCrLf + "Install the correct driver.", "ERR_NO_TARGET(-40)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -50 'ErrorCode.ERR_NO_MEMORY
+                    Case ErrorCode.ERR_NO_MEMORY
                         MessageBox.Show("Insufficient memory." + vbCrLf + " Close other applications or add more memory.", "ERR_NO_MEMORY (-50)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -60 'ErrorCode.ERR_HANDLE
+                    Case ErrorCode.ERR_HANDLE
                         MessageBox.Show("The handle parameter is incorrect." + vbCrLf + " Ensure the handle parameter is the return value of BiOpenMonPrinter.", "ERR_HANDLE (-60)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -70 'ErrorCode.ERR_TIMEOUT
+                    Case ErrorCode.ERR_TIMEOUT
                         MessageBox.Show("API is not finished correctly." + vbCrLf + " Check the device status.", "ERR_TIMEOUT (-70)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -80 'ErrorCode.ERR_ACCESS
+                    Case ErrorCode.ERR_ACCESS
                         MessageBox.Show("Accessing device is not possible." + vbCrLf + " The device is used by another application." + vbCrLf + "Close other applications and try again.", "ERR_ACCESS (-80)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -90 'ErrorCode.ERR_PARAM
+                    Case ErrorCode.ERR_PARAM
                         MessageBox.Show("Incorrect parameter.", "ERR_PARAM (-90)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -100 'ErrorCode.ERR_NOT_SUPPORT
+                    Case ErrorCode.ERR_NOT_SUPPORT
                         MessageBox.Show("This API is not available." + vbCrLf + " Ensure BiESCNEnable is called.", "ERR_NOT_SUPPORT (-100)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -110 'ErrorCode.ERR_OFFLINE
+                    Case ErrorCode.ERR_OFFLINE
                         MessageBox.Show("The device is offline." + vbCrLf + " Check the device status and try again.", "ERR_OFFLINE (-110)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -120 'ErrorCode.ERR_NOT_EPSON
+                    Case ErrorCode.ERR_NOT_EPSON
                         MessageBox.Show("The device is not EPSON product.", "ERR_NOT_EPSON (-120)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -130 'ErrorCode.ERR_WITHOUT_CB
+                    Case ErrorCode.ERR_WITHOUT_CB
                         ' The flag is cleared only here, after the cancel-specific text has been
                         ' shown once.
                         If (m_bScanCancelError) Then
@@ -561,81 +560,81 @@ Namespace TMS_Sample.TMS_Sample
                         Else
                             MessageBox.Show("The callback is not registered.", "ERR_WITHOUT_CB (-130)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         End If
-                    Case -140 'ErrorCode.ERR_BUFFER_OVER_FLOW
+                    Case ErrorCode.ERR_BUFFER_OVER_FLOW
                         MessageBox.Show("Insufficient memory.", "ERR_BUFFER_OVER_FLOW (-140)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -150 'ErrorCode.ERR_REGISTRY
+                    Case ErrorCode.ERR_REGISTRY
                         MessageBox.Show("Incorrect registry information.. " + vbCrLf + "Reinstall the driver.", "ERR_REGISTRY (-150)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -300 'ErrorCode.ERR_PAPERINSERT_TIMEOUT
+                    Case ErrorCode.ERR_PAPERINSERT_TIMEOUT
                         MessageBox.Show("Paper insertion timeout." + vbCrLf + "Insert the paper and try again.", "ERR_PAPERINSERT_TIMEOUT (-300)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -310 'ErrorCode.ERR_EXEC_FUNCTION
+                    Case ErrorCode.ERR_EXEC_FUNCTION
                         MessageBox.Show("Another API is running." + vbCrLf + " Retry after it completed.", "ERR_EXEC_FUNCTION (-310) ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -320 'ErrorCode.ERR_EXEC_MICR
+                    Case ErrorCode.ERR_EXEC_MICR
                         MessageBox.Show("Cannot execute because MICR reading is in progress." + vbCrLf + "Try again when it is completed.", "ERR_EXEC_MICR (-320)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -330 'ErrorCode.ERR_EXEC_SCAN
+                    Case ErrorCode.ERR_EXEC_SCAN
                         MessageBox.Show("Cannot execute because scanning is in progress." + vbCrLf + "Try again when it is completed.", "ERR_EXEC_SCAN (-330)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -400 'ErrorCode.ERR_RESET
+                    Case ErrorCode.ERR_RESET
                         MessageBox.Show("The device is being reset." + vbCrLf + " Try again after the reset is completed.", "ERR_RESET(-400)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -430 'ErrorCode.ERR_ABORT
+                    Case ErrorCode.ERR_ABORT
                         MessageBox.Show("Reading operation is canceled.", "ERR_ABORT (-430)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -440 'ErrorCode.ERR_MICR
+                    Case ErrorCode.ERR_MICR
                         MessageBox.Show("MICR reading failed.", "ERR_MICR (-440)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -450 'ErrorCode.ERR_SCAN
+                    Case ErrorCode.ERR_SCAN
                         MessageBox.Show("Image scanning failed.", "ERR_SCAN (-450)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -460 'ErrorCode.ERR_LINE_OVERFLOW
+                    Case ErrorCode.ERR_LINE_OVERFLOW
                         MessageBox.Show("Too many lines to print. " + vbCrLf + " Reduce the lines.", "ERR_LINE_OVERFLOW (-460)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1010 'ErrorCode.ERR_PAPER_PILED
+                    Case ErrorCode.ERR_PAPER_PILED
                         MessageBox.Show("Double feed is detected.", "ERR_PAPER_PILED(-1010)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1020 'ErrorCode.ERR_PAPER_JAM
+                    Case ErrorCode.ERR_PAPER_JAM
                         MessageBox.Show("Paper jam occurred." + vbCrLf + " Operation is canceled.", "ERR_PAPER_JAM(-1020)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1030 'ErrorCode.ERR_COVER_OPEN
+                    Case ErrorCode.ERR_COVER_OPEN
                         MessageBox.Show("Cover open." + vbCrLf + " Operation is canceled.", "ERR_COVER_OPEN(-1030)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1040 'ErrorCode.ERR_MICR_NODATA
+                    Case ErrorCode.ERR_MICR_NODATA
                         MessageBox.Show("No MICR data.", "ERR_MICR_NODATA(-1040)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1050 'ErrorCode.ERR_MICR_BADDATA
+                    Case ErrorCode.ERR_MICR_BADDATA
                         MessageBox.Show("MICR data is incorrect.", "ERR_MICR_BADDATA(-1050)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1070 'ErrorCode.ERR_MICR_NOISE
+                    Case ErrorCode.ERR_MICR_NOISE
                         MessageBox.Show("External noise error.", "ERR_MICR_NOISE(-1070)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1080 'ErrorCode.ERR_SCN_COMPRESS
+                    Case ErrorCode.ERR_SCN_COMPRESS
                         MessageBox.Show("Image compressing error." + vbCrLf + "Processing is canceled.", "ERR_SCN_COMPRESS(-1080)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1090 'ErrorCode.ERR_PAPER_EXIST
+                    Case ErrorCode.ERR_PAPER_EXIST
                         MessageBox.Show("Paper exists on the feed path. " + vbCrLf + "Remove the paper.", "ERR_PAPER_EXIST(-1090)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1100 'ErrorCode.ERR_PAPER_INSERT
+                    Case ErrorCode.ERR_PAPER_INSERT
                         MessageBox.Show("Paper insertion error.", "ERR_PAPER_INSERT(-1100)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -2000 'ErrorCode.ERR_EXEC_SCAN_CHECK_CONTINUOUS
+                    Case ErrorCode.ERR_EXEC_SCAN_CHECK_CONTINUOUS
                         MessageBox.Show("Cannot execute because continuous scanning is in progress." + vbCrLf + " Try again when it is completed.", "ERR_EXEC_SCAN_CHECK_CONTINUOUS (-2000)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -2010 'ErrorCode.ERR_EXEC_SCAN_CHECK_ONEBYONE
+                    Case ErrorCode.ERR_EXEC_SCAN_CHECK_ONEBYONE
                         MessageBox.Show("Cannot execute because one by one scanning is in progress." + vbCrLf + "Try again when it is completed.", "ERR_EXEC_SCAN_CHECK_ONEBYONE (-2010)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -2020 'ErrorCode.ERR_EXEC_SCAN_IDCARD
+                    Case ErrorCode.ERR_EXEC_SCAN_IDCARD
                         MessageBox.Show("Cannot execute because card scanning is in progress." + vbCrLf + " Try again when it is completed.", "ERR_EXEC_SCAN_IDCARD (-2020)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -2030 'ErrorCode.ERR_EXEC_PRINT_ROLLPAPER
+                    Case ErrorCode.ERR_EXEC_PRINT_ROLLPAPER
                         MessageBox.Show("Cannot execute because another application is printing on roll paper." + vbCrLf + " Try again after printing is completed.", "ERR_EXEC_PRINT_ROLLPAPER (-2030)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -2040 'ErrorCode.ERR_EXEC_PRINT_VALIDATION
+                    Case ErrorCode.ERR_EXEC_PRINT_VALIDATION
                         MessageBox.Show("Cannot execute because another application is printing on cut sheet paper." + vbCrLf + " Try again after printing is completed.", "ERR_EXEC_PRINT_VALIDATION (-2040)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -420 'ErrorCode.ERR_THREAD
+                    Case ErrorCode.ERR_THREAD
                         MessageBox.Show("Failed to start a thread.", "ERR_THREAD (-420)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -230 'ErrorCode.ERR_IMAGE_FILEOPEN
+                    Case ErrorCode.ERR_IMAGE_FILEOPEN
                         MessageBox.Show("Failed to open a file." + vbCrLf + "Check file path or authority.", "ERR_IMAGE_FILEOPEN(-230)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -240 'ErrorCode.ERR_IMAGE_UNKNOWNFORMAT
+                    Case ErrorCode.ERR_IMAGE_UNKNOWNFORMAT
                         MessageBox.Show("Specified file format is incorrect." + vbCrLf + "Set correct file format.", "ERR_IMAGE_UNKNOWNFORMAT(-240)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1000 'ErrorCode.ERR_SIZE
+                    Case ErrorCode.ERR_SIZE
                         MessageBox.Show("Cannot print in specified size." + vbCrLf + "Set printing area correctly.", "ERR_SIZE(-1000)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -220 'ErrorCode.ERR_NOT_FOUND
+                    Case ErrorCode.ERR_NOT_FOUND
                         MessageBox.Show("Data not found.", "ERR_NOT_FOUND (-220)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -470 'ErrorCode.ERR_NOT_EXEC
+                    Case ErrorCode.ERR_NOT_EXEC
                         MessageBox.Show("Scanning is not started." + vbCrLf + " Try again.", "ERR_NOT_EXEC (-470)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1130 'ErrorCode.ERR_BARCODE_NODATA
+                    Case ErrorCode.ERR_BARCODE_NODATA
                         MessageBox.Show("Failed to detect barcode.", "ERR_BARCODE_NODATA(-1130)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1060 'ErrorCode.ERR_MICR_PARSE
+                    Case ErrorCode.ERR_MICR_PARSE
                         MessageBox.Show("Failed to parse the MICR strings.", "ERR_MICR_PARSE(-1060)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1120 'ErrorCode.ERR_SCN_IQA
+                    Case ErrorCode.ERR_SCN_IQA
                         MessageBox.Show("It did not pass in IQA test.", "ERR_SCN_IQA(-1120)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1180 'ErrorCode.ERR_PRINT_DATA_LENGTH_EXCEED
+                    Case ErrorCode.ERR_PRINT_DATA_LENGTH_EXCEED
                         MessageBox.Show("Printing data length exceeds the paper size.", "ERR_PRINT_DATA_LENGTH_EXCEED(-1180)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1190 'ErrorCode.ERR_PRINT_DATA_UNRECEIVE
+                    Case ErrorCode.ERR_PRINT_DATA_UNRECEIVE
                         MessageBox.Show("Printing data is not received.", "ERR_PRINT_DATA_UNRECEIVE(-1190)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -1200 'ErrorCode.ERR_INK_STATUS
+                    Case ErrorCode.ERR_INK_STATUS
                         MessageBox.Show("Ink is low." + vbLf + "Replace the ink cartridge.", "ERR_INK_STATUS(-1200)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                    Case -290 'ErrorCode.ERR_IMAGE_FILEREAD
+                    Case ErrorCode.ERR_IMAGE_FILEREAD
                         MessageBox.Show("Image file read error.", "ERR_IMAGE_FILEREAD(-290)", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Case Else
                         MessageBox.Show(errResult.ToString(), "ERR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -645,109 +644,109 @@ Namespace TMS_Sample.TMS_Sample
 
         Private Function GetErrorString(ByVal errResultCode As ErrorCode) As String
             Select Case errResultCode
-                Case 0
+                Case ErrorCode.SUCCESS
                     Return "SUCCESS"
-                Case -10  'ERR_TYPE 
+                Case ErrorCode.ERR_TYPE
                     Return "ERR_TYPE (-10)"
-                Case -20  'ErrorCode.ERR_OPENED
+                Case ErrorCode.ERR_OPENED
                     Return "ERR_OPENED (-20)"
-                Case -30  'ErrorCode.ERR_NO_PRINTER
+                Case ErrorCode.ERR_NO_PRINTER
                     Return "ERR_NO_PRINTER (-30)"
-                Case -40  'ErrorCode.ERR_NO_TARGET
+                Case ErrorCode.ERR_NO_TARGET
                     Return "ERR_NO_TARGET(-40)"
-                Case -50  'ErrorCode.ERR_NO_MEMORY
+                Case ErrorCode.ERR_NO_MEMORY
                     Return "ERR_NO_MEMORY (-50)"
-                Case -60  'ErrorCode.ERR_HANDLE
+                Case ErrorCode.ERR_HANDLE
                     Return "ERR_HANDLE (-60)"
-                Case -70  'ErrorCode.ERR_TIMEOUT
+                Case ErrorCode.ERR_TIMEOUT
                     Return "ERR_TIMEOUT (-70)"
-                Case -80  'ErrorCode.ERR_ACCESS
+                Case ErrorCode.ERR_ACCESS
                     Return "ERR_ACCESS (-80)"
-                Case -90  'ErrorCode.ERR_PARAM
+                Case ErrorCode.ERR_PARAM
                     Return "ERR_PARAM (-90)"
-                Case -100  'ErrorCode.ERR_NOT_SUPPORT
+                Case ErrorCode.ERR_NOT_SUPPORT
                     Return "ERR_NOT_SUPPORT (-100)"
-                Case -110  'ErrorCode.ERR_OFFLINE
+                Case ErrorCode.ERR_OFFLINE
                     Return "ERR_OFFLINE (-110)"
-                Case -120  'ErrorCode.ERR_NOT_EPSON
+                Case ErrorCode.ERR_NOT_EPSON
                     Return "ERR_NOT_EPSON (-120)"
-                Case -130  'ErrorCode.ERR_WITHOUT_CB
+                Case ErrorCode.ERR_WITHOUT_CB
                     Return "ERR_WITHOUT_CB (-130)"
-                Case -140  'ErrorCode.ERR_BUFFER_OVER_FLOW
+                Case ErrorCode.ERR_BUFFER_OVER_FLOW
                     Return "ERR_BUFFER_OVER_FLOW (-140)"
-                Case -150  'ErrorCode.ERR_REGISTRY
+                Case ErrorCode.ERR_REGISTRY
                     Return "ERR_REGISTRY (-150)"
-                Case -300  'ErrorCode.ERR_PAPERINSERT_TIMEOUT
+                Case ErrorCode.ERR_PAPERINSERT_TIMEOUT
                     Return "ERR_PAPERINSERT_TIMEOUT (-300)"
-                Case -310  'ErrorCode.ERR_EXEC_FUNCTION
+                Case ErrorCode.ERR_EXEC_FUNCTION
                     Return "ERR_EXEC_FUNCTION (-310) "
-                Case -320  'ErrorCode.ERR_EXEC_MICR
+                Case ErrorCode.ERR_EXEC_MICR
                     Return "ERR_EXEC_MICR (-320)"
-                Case -330  'ErrorCode.ERR_EXEC_SCAN
+                Case ErrorCode.ERR_EXEC_SCAN
                     Return "ERR_EXEC_SCAN (-330)"
-                Case -400  'ErrorCode.ERR_RESET
+                Case ErrorCode.ERR_RESET
                     Return "ERR_RESET(-400)"
-                Case -430  'ErrorCode.ERR_ABORT
+                Case ErrorCode.ERR_ABORT
                     Return "ERR_ABORT (-430)"
-                Case -440  'ErrorCode.ERR_MICR
+                Case ErrorCode.ERR_MICR
                     Return "ERR_MICR (-440)"
-                Case -450  'ErrorCode.ERR_SCAN
+                Case ErrorCode.ERR_SCAN
                     Return "ERR_SCAN (-450)"
-                Case -460  'ErrorCode.ERR_LINE_OVERFLOW
+                Case ErrorCode.ERR_LINE_OVERFLOW
                     Return "ERR_LINE_OVERFLOW (-460)"
-                Case -1010  'ErrorCode.ERR_PAPER_PILED
+                Case ErrorCode.ERR_PAPER_PILED
                     Return "ERR_PAPER_PILED(-1010)"
-                Case -1020  'ErrorCode.ERR_PAPER_JAM
+                Case ErrorCode.ERR_PAPER_JAM
                     Return "ERR_PAPER_JAM(-1020)"
-                Case -1030  'ErrorCode.ERR_COVER_OPEN
+                Case ErrorCode.ERR_COVER_OPEN
                     Return "ERR_COVER_OPEN(-1030)"
-                Case -1040  'ErrorCode.ERR_MICR_NODATA
+                Case ErrorCode.ERR_MICR_NODATA
                     Return "ERR_MICR_NODATA(-1040)"
-                Case -1050  'ErrorCode.ERR_MICR_BADDATA
+                Case ErrorCode.ERR_MICR_BADDATA
                     Return "ERR_MICR_BADDATA(-1050)"
-                Case -1070  'ErrorCode.ERR_MICR_NOISE
+                Case ErrorCode.ERR_MICR_NOISE
                     Return "ERR_MICR_NOISE(-1070)"
-                Case -1080  'ErrorCode.ERR_SCN_COMPRESS
+                Case ErrorCode.ERR_SCN_COMPRESS
                     Return "ERR_SCN_COMPRESS(-1080)"
-                Case -1090  'ErrorCode.ERR_PAPER_EXIST
+                Case ErrorCode.ERR_PAPER_EXIST
                     Return "ERR_PAPER_EXIST(-1090)"
-                Case -1100  'ErrorCode.ERR_PAPER_INSERT
+                Case ErrorCode.ERR_PAPER_INSERT
                     Return "ERR_PAPER_INSERT(-1100)"
-                Case -2000  'ErrorCode.ERR_EXEC_SCAN_CHECK_CONTINUOUS
+                Case ErrorCode.ERR_EXEC_SCAN_CHECK_CONTINUOUS
                     Return "ERR_EXEC_SCAN_CHECK_CONTINUOUS (-2000)"
-                Case -2010  'ErrorCode.ERR_EXEC_SCAN_CHECK_ONEBYONE
+                Case ErrorCode.ERR_EXEC_SCAN_CHECK_ONEBYONE
                     Return "ERR_EXEC_SCAN_CHECK_ONEBYONE (-2010)"
-                Case -2020  'ErrorCode.ERR_EXEC_SCAN_IDCARD
+                Case ErrorCode.ERR_EXEC_SCAN_IDCARD
                     Return "ERR_EXEC_SCAN_IDCARD (-2020)"
-                Case -2030  'ErrorCode.ERR_EXEC_PRINT_ROLLPAPER
+                Case ErrorCode.ERR_EXEC_PRINT_ROLLPAPER
                     Return "ERR_EXEC_PRINT_ROLLPAPER (-2030)"
-                Case -2040  'ErrorCode.ERR_EXEC_PRINT_VALIDATION
+                Case ErrorCode.ERR_EXEC_PRINT_VALIDATION
                     Return "ERR_EXEC_PRINT_VALIDATION (-2040)"
-                Case -420  'ErrorCode.ERR_THREAD
+                Case ErrorCode.ERR_THREAD
                     Return "ERR_THREAD (-420)"
-                Case -230  'ErrorCode.ERR_IMAGE_FILEOPEN
+                Case ErrorCode.ERR_IMAGE_FILEOPEN
                     Return "ERR_IMAGE_FILEOPEN(-230)"
-                Case -240  'ErrorCode.ERR_IMAGE_UNKNOWNFORMAT
+                Case ErrorCode.ERR_IMAGE_UNKNOWNFORMAT
                     Return "ERR_IMAGE_UNKNOWNFORMAT(-240)"
-                Case -1000  'ErrorCode.ERR_SIZE
+                Case ErrorCode.ERR_SIZE
                     Return "ERR_SIZE(-1000)"
-                Case -220  'ErrorCode.ERR_NOT_FOUND
+                Case ErrorCode.ERR_NOT_FOUND
                     Return "ERR_NOT_FOUND (-220)"
-                Case -470  'ErrorCode.ERR_NOT_EXEC
+                Case ErrorCode.ERR_NOT_EXEC
                     Return "ERR_NOT_EXEC (-470)"
-                Case -1130  'ErrorCode.ERR_BARCODE_NODATA
+                Case ErrorCode.ERR_BARCODE_NODATA
                     Return "ERR_BARCODE_NODATA(-1130)"
-                Case -1060  'ErrorCode.ERR_MICR_PARSE
+                Case ErrorCode.ERR_MICR_PARSE
                     Return "ERR_MICR_PARSE(-1060)"
-                Case -1120  'ErrorCode.ERR_SCN_IQA
+                Case ErrorCode.ERR_SCN_IQA
                     Return "ERR_SCN_IQA(-1120)"
-                Case -1180  'ErrorCode.ERR_PRINT_DATA_LENGTH_EXCEED
+                Case ErrorCode.ERR_PRINT_DATA_LENGTH_EXCEED
                     Return "ERR_PRINT_DATA_LENGTH_EXCEED(-1180)"
-                Case -1190  'ErrorCode.ERR_PRINT_DATA_UNRECEIVE
+                Case ErrorCode.ERR_PRINT_DATA_UNRECEIVE
                     Return "ERR_PRINT_DATA_UNRECEIVE(-1190)"
-                Case -1200  'ErrorCode.ERR_INK_STATUS
+                Case ErrorCode.ERR_INK_STATUS
                     Return "ERR_INK_STATUS(-1200)"
-                Case -290  'ErrorCode.ERR_IMAGE_FILEREAD
+                Case ErrorCode.ERR_IMAGE_FILEREAD
                     Return "ERR_IMAGE_FILEREAD(-290)"
                 Case Else
                     ' Codes without a case fall back to the enum's own ToString.
