@@ -2263,8 +2263,6 @@ Public Class TMS_SampleForm
             '   Saves the image into a file named with the current transaction number.
             Try
                 If Not objImageResult.GetImageData() Is Nothing Then
-                    Dim stream As IO.Stream = objImageResult.GetImageData()
-                    Dim imageSize As Integer = objImageResult.GetImageSize()
                     Dim transactionNumber As Integer = objImageResult.GetTransactionNumber()
 
                     savePath = PrepareFolder()
